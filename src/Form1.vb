@@ -40,7 +40,7 @@ Public Class Form1
             ' Strips the four-character ".dbf" extension, then the folder, so "C:\data\ORDERS.dbf"
             ' becomes "ORDERS".
             FileName = FileName.Substring(0, FileName.Length - 4)
-            FileName = FileName.Substring(FileName.LastIndexOf("\") + 1)
+            FileName = FileName.Substring(FileName.LastIndexOf(Path.DirectorySeparatorChar) + 1)
 
             Dim swDBF As StreamWriter = File.CreateText(TextBox1.Text & "\" & FileName & ".csv")
 
