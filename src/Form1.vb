@@ -26,10 +26,17 @@ Public Class Form1
         cbDBF("Extended Properties") = "dBase III;"
         Dim strCon = cbDBF.ConnectionString
         Dim cnDBF As New OleDbConnection(strCon)
-        cnDBF.Open()
-
-        Dim dbfFiles As String() = Directory.GetFiles(TextBox1.Text, "*.dbf")
+        Dim dbfFiles As String()
+        Try
+            cnDBF.Open()
+            dbfFiles = Directory.GetFiles(TextBox1.Text, "*.dbf")
+        Catch ex As Exception
+            cnDBF.Close()
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Exit Sub
+        End Try
         If dbfFiles.GetUpperBound(0) = -1 Then
+            cnDBF.Close()
             MsgBox("No DBF files found!", MsgBoxStyle.Information)
             Exit Sub
         End If
@@ -89,6 +96,7 @@ Public Class Form1
             TextBox2.AppendText("done." & vbCrLf)
             Application.DoEvents()
         Next
+        cnDBF.Close()
         MsgBox("Done!", MsgBoxStyle.OkOnly, vbNullString)
     End Sub
 

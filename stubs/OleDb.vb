@@ -40,6 +40,10 @@ Namespace Global.System.Data.OleDb
                 Throw New DirectoryNotFoundException("'" & Folder & "' is not a valid path.")
             End If
         End Sub
+
+        ' Reads keep no file open, so there is nothing to release.
+        Public Sub Close()
+        End Sub
     End Class
 
     Public Class OleDbDataAdapter

@@ -92,9 +92,11 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub ConvertWithAnEmptyPathSaysSo()
+    Public Sub ConvertWithAnEmptyOrMissingPathSaysSo()
         Form.TextBox1.Text = " "
         Assert.Equal({"Path empty!"}, ClickAndClose(Form.Button2))
+        Form.TextBox1.Text = Path.Combine(Folder, "missing")
+        Assert.Single(ClickAndClose(Form.Button2))
     End Sub
 
     <Fact>
