@@ -53,8 +53,8 @@ Public Class Form1
 
             Try
                 ' The table is named by its file name, so the query reads the same file being
-                ' logged.
-                Dim dbfQuery As String = "SELECT * FROM " & FileName & ".dbf"
+                ' logged; the brackets take a name with a space or other sign.
+                Dim dbfQuery As String = "SELECT * FROM [" & FileName & ".dbf]"
                 Dim dbfDA As New OleDbDataAdapter(dbfQuery, cnDBF)
                 Dim dbfDS As New DataSet()
                 dbfDA.Fill(dbfDS)
@@ -75,7 +75,7 @@ Public Class Form1
                 For Each row As DataRow In dbfDS.Tables(0).Rows
                     ColumnsWritten = 1
                     For Each column As DataColumn In dbfDS.Tables(0).Columns
-                        swDBF.Write("""" & row(ColumnsWritten - 1) & """")
+                        swDBF.Write("""" & Replace(row(ColumnsWritten - 1) & "", """", """""") & """")
                         ColumnsWritten += 1
 
                         If ColumnsWritten <= dbfDS.Tables(0).Columns.Count Then

@@ -51,9 +51,15 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly Table As String
         Private ReadOnly Connection As OleDbConnection
 
-        ' Takes the table from "SELECT * FROM NAME.dbf".
+        ' Takes the table from "SELECT * FROM NAME.dbf", or from "SELECT * FROM [NAME.dbf]" where
+        ' the name holds a space or other sign, which SQL takes only in brackets.
         Public Sub New(ByVal SelectCommand As String, ByVal Connection As OleDbConnection)
             Table = SelectCommand.Substring(SelectCommand.ToUpperInvariant().LastIndexOf(" FROM ") + 6).Trim()
+            If Table.StartsWith("[") AndAlso Table.EndsWith("]") Then
+                Table = Table.Substring(1, Table.Length - 2)
+            ElseIf Not Table.All(Function(C) Char.IsLetterOrDigit(C) OrElse C = "_"c OrElse C = "."c) Then
+                Throw New InvalidOperationException("Syntax error in FROM clause.")
+            End If
             Me.Connection = Connection
         End Sub
 

@@ -65,13 +65,13 @@ Public Class Form1Tests
     <Fact>
     Public Sub ConvertWritesEachTableWithFiveRowsInDebugMode()
         WritePeople()
-        WriteTable(Path.Combine(Folder, "CODES.dbf"), {"CODE C 4"}, {({" ", "A"})})
+        WriteTable(Path.Combine(Folder, "MY CODES-2.dbf"), {"CODE C 8"}, {({" ", "5"" disk"})})
         Form.TextBox1.Text = Folder
         Assert.Equal({"Done!"}, ClickAndClose(Form.Button2))
         Dim People = File.ReadAllLines(Path.Combine(Folder, "PEOPLE.csv"))
         Assert.Equal(6, People.Length)
         Assert.Equal(Line("NAME", "QTY", "PRICE", "BORN", "OK", "NOTE"), People(0))
-        Assert.Equal({Line("CODE"), Line("A")}, File.ReadAllLines(Path.Combine(Folder, "CODES.csv")))
+        Assert.Equal({Line("CODE"), """5"""" disk"""}, File.ReadAllLines(Path.Combine(Folder, "MY CODES-2.csv")))
         Assert.Contains("Converting: " & Path.Combine(Folder, "PEOPLE.dbf") & vbCrLf & "done." & vbCrLf, Form.TextBox2.Text)
     End Sub
 
