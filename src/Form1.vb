@@ -89,7 +89,11 @@ Public Class Form1
                     If AppSettings.IsDebug() And RowsWritten > 5 Then Exit For
                 Next
             Catch ex As Exception
-
+                ' Drops the partial CSV and logs the error in place of "done.".
+                swDBF.Close()
+                File.Delete(TextBox1.Text & "\" & FileName & ".csv")
+                TextBox2.AppendText("failed: " & ex.Message & vbCrLf)
+                Continue For
             End Try
 
             swDBF.Close()

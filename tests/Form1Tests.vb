@@ -100,6 +100,16 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub ConvertLogsATableThatFailsAndLeavesNoCsv()
+        File.WriteAllBytes(Path.Combine(Folder, "BAD.dbf"), {3})
+        Form.TextBox1.Text = Folder
+        Assert.Equal({"Done!"}, ClickAndClose(Form.Button2))
+        Assert.StartsWith("Converting: " & Path.Combine(Folder, "BAD.dbf") & vbCrLf & "failed: ", Form.TextBox2.Text)
+        Assert.DoesNotContain("done.", Form.TextBox2.Text)
+        Assert.False(File.Exists(Path.Combine(Folder, "BAD.csv")))
+    End Sub
+
+    <Fact>
     Public Sub ConvertWithNoTablesSaysSoAndWritesNothing()
         Form.TextBox1.Text = Folder
         Assert.Equal({"No DBF files found!"}, ClickAndClose(Form.Button2))
