@@ -1,7 +1,7 @@
 <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "2.0.0.0"), _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
-Friend Module Resources2
+Friend Module Resources
 
     Private resourceMan As Global.System.Resources.ResourceManager
 
