@@ -24,8 +24,7 @@ Public Class Form1
         ' Jet with dBase III treats the chosen folder as the database and each .dbf file in it as
         ' a table.
         cbDBF("Extended Properties") = "dBase III;"
-        Dim strCon = cbDBF.ConnectionString
-        Dim cnDBF As New OleDbConnection(strCon)
+        Dim cnDBF As New OleDbConnection(cbDBF.ConnectionString)
         Dim dbfFiles As String()
         Try
             cnDBF.Open()
