@@ -48,7 +48,8 @@ Public Class Form1
             FileName = FileName.Substring(0, FileName.Length - 4)
             FileName = FileName.Substring(FileName.LastIndexOf(Path.DirectorySeparatorChar) + 1)
 
-            Dim swDBF As StreamWriter = File.CreateText(TextBox1.Text & "\" & FileName & ".csv")
+            Dim csvFile As String = TextBox1.Text & "\" & FileName & ".csv"
+            Dim swDBF As StreamWriter = File.CreateText(csvFile)
 
             Try
                 ' The table is named by its file name, so the query reads the same file being
@@ -90,7 +91,7 @@ Public Class Form1
             Catch ex As Exception
                 ' Drops the partial CSV and logs the error in place of "done.".
                 swDBF.Close()
-                File.Delete(TextBox1.Text & "\" & FileName & ".csv")
+                File.Delete(csvFile)
                 TextBox2.AppendText("failed: " & ex.Message & vbCrLf)
                 Continue For
             End Try
